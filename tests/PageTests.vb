@@ -68,8 +68,9 @@ Public Class PageTests
         Assert.Contains("<strong><span id=""FunctionCall""></span></strong>", site.Get("").Content.ReadAsStringAsync().Result)
         Dim refused = site.Get("?FunctionCall=%3Cscript%3E")
         Assert.Equal(500, CInt(refused.StatusCode))
-        Assert.DoesNotContain("FunctionCall=""<script>", refused.Content.ReadAsStringAsync().Result)
-        Assert.DoesNotContain("<span id=""FunctionCall""><script>", refused.Content.ReadAsStringAsync().Result)
+        Dim errorPage = refused.Content.ReadAsStringAsync().Result
+        Assert.DoesNotContain("FunctionCall=""<script>", errorPage)
+        Assert.DoesNotContain("<span id=""FunctionCall""><script>", errorPage)
     End Sub
 
     <Fact>
