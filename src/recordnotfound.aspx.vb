@@ -18,10 +18,7 @@ Namespace ASP
             ' only while the flag is false, and the flag is set only after both are assigned.
             If Not initialized Then
                 stringResource = ReadStringResource()
-                Dim dependencies(1) As String
-                dependencies(0) = "~/error/recordnotfound.aspx"
-                dependencies(1) = "~/error/recordnotfound.aspx.vb"
-                fileDependencies = GetWrappedFileDependencies(dependencies)
+                fileDependencies = GetWrappedFileDependencies({"~/error/recordnotfound.aspx", "~/error/recordnotfound.aspx.vb"})
                 initialized = True
             End If
             ' This is outside the If, so it runs on every construction. ScriptTimeout is in
