@@ -9,7 +9,7 @@ Namespace ASP
 
         Private Shared initialized As Boolean
         Private Shared stringResource As Object
-        Private Shared fileDependencies As Object
+        Private Shared wrappedFileDependencies As Object
 
         <DebuggerNonUserCode()>
         Public Sub New()
@@ -18,7 +18,7 @@ Namespace ASP
             ' only while the flag is false, and the flag is set only after both are assigned.
             If Not initialized Then
                 stringResource = ReadStringResource()
-                fileDependencies = GetWrappedFileDependencies({"~/error/recordnotfound.aspx", "~/error/recordnotfound.aspx.vb"})
+                wrappedFileDependencies = GetWrappedFileDependencies({"~/error/recordnotfound.aspx", "~/error/recordnotfound.aspx.vb"})
                 initialized = True
             End If
             ' This is outside the If, so it runs on every construction. ScriptTimeout is in
@@ -264,7 +264,7 @@ Namespace ASP
             SetStringResourcePointer(stringResource, 0)
             BuildControlTree(Me)
             ' Registers the .aspx and .vb files as dependencies of this page.
-            AddWrappedFileDependencies(fileDependencies)
+            AddWrappedFileDependencies(wrappedFileDependencies)
             ' Turns on request validation for form, query string and cookie values as they are
             ' read later in the request.
             Request.ValidateInput()
