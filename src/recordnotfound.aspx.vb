@@ -199,8 +199,8 @@ Namespace ASP
             panel.ID = "MainPanel"
             ' Fills its container in both directions, so the outer container decides the visible
             ' size.
-            panel.Width = New Unit(100.0R, UnitType.Percentage)
-            panel.Height = New Unit(100.0R, UnitType.Percentage)
+            panel.Width = New Unit(100, UnitType.Percentage)
+            panel.Height = New Unit(100, UnitType.Percentage)
             panel.CssClass = "mainPanel"
             ' The error title, the message, the debug block and the closing markup render inside
             ' this AJAX panel in this order.
